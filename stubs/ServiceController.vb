@@ -37,8 +37,9 @@ Namespace Global.System.ServiceProcess
         End Function
 
         Private Function Pid() As Integer
-            If Not IO.File.Exists(LockFile()) Then Return 0
-            Dim Id As Integer = CInt(IO.File.ReadAllText(LockFile()).Trim())
+            Dim Lock As String = LockFile()
+            If Not IO.File.Exists(Lock) Then Return 0
+            Dim Id As Integer = CInt(IO.File.ReadAllText(Lock).Trim())
             Return If(IO.Directory.Exists("/proc/" & Id), Id, 0)
         End Function
 

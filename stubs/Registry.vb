@@ -13,10 +13,15 @@ Namespace Global.Microsoft.Win32
     End Class
 
     Public Class RegistryKey
+        Implements IDisposable
         Private ReadOnly Folder As String
 
         Friend Sub New(ByVal Folder As String)
             Me.Folder = Folder
+        End Sub
+
+        ' A key holds no handle here, so there is nothing to release.
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
         Public Function CreateSubKey(ByVal Name As String) As RegistryKey

@@ -6,6 +6,7 @@
 Namespace Global.System.ServiceProcess
 
     Public Class ServiceController
+        Inherits ComponentModel.Component
         Public Property ServiceName As String
 
         Public Sub Refresh()

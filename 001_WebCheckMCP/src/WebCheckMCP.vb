@@ -38,11 +38,12 @@ Public Class WebCheckMCP
         '
         '   Procedure to restart the WebCheckSrv Service
         '
+        Dim SC As New System.ServiceProcess.ServiceController
         Try
             If IsActive Then
                 ' True only when this call moved the service out of Stopped, so a notice is sent
                 ' once per change, not every minute.
-                If Service_Start(ServiceName, New System.ServiceProcess.ServiceController) Then
+                If Service_Start(ServiceName, SC) Then
                     WLog(ServiceName & " Started by WebCheckMCP Service Controller", True, True)
                     If CBool(GetAppSetting("SCEMail_Active", "True")) Then
                         ' Mail needs both flags. EMMCP defaults to 0, which converts to False.
@@ -54,7 +55,7 @@ Public Class WebCheckMCP
                     End If
                 End If
             Else
-                If Service_Stop(ServiceName, New System.ServiceProcess.ServiceController) Then
+                If Service_Stop(ServiceName, SC) Then
                     WLog(ServiceName & " Stopped By WebCheckMCP Service Controller", True, True)
                     If CBool(GetAppSetting("SCEmail_Active", "True")) Then
                         If CBool(GetAppSetting("EMMCP", 0)) Then
@@ -67,6 +68,8 @@ Public Class WebCheckMCP
             End If
         Catch ex As Exception
             WLog("WebCheckMCP - Error in ProcProc" & vbCrLf & ex.Message & vbCrLf & ex.StackTrace, False)
+        Finally
+            SC.Dispose()
         End Try
     End Sub
     Protected Overrides Sub OnStop()
@@ -104,16 +107,19 @@ Public Class WebCheckMCP
         End Try
     End Sub
     ''' <summary>
-    ''' Returns False on any send failure, and the exception is dropped.
+    ''' Returns False on any send failure, and the exception is kept in LastIntError.
     ''' </summary>
     Public Function Send_EMail(ByVal TxtBody As String, ByVal TxtSubject As String, ByVal EMTo As String) As Boolean
         Dim RV As Boolean = True
         Try
-            Dim message As New MailMessage(GetAppSetting("EMailSender", "admin@company.example"), EMTo, TxtSubject, TxtBody)
-            message.IsBodyHtml = False
-            Dim smtp As New SmtpClient(GetAppSetting("EMailSerNam", "mail.company.example"))
-            smtp.Send(message)
+            Using message As New MailMessage(GetAppSetting("EMailSender", "admin@company.example"), EMTo, TxtSubject, TxtBody)
+                message.IsBodyHtml = False
+                Using smtp As New SmtpClient(GetAppSetting("EMailSerNam", "mail.company.example"))
+                    smtp.Send(message)
+                End Using
+            End Using
         Catch ex As Exception
+            LastIntError = ex.Message & vbCrLf & ex.StackTrace
             RV = False
         End Try
         Return RV
@@ -130,6 +136,8 @@ Public Class WebCheckMCP
                 Service_Stop = True
             End If
         Catch ex As Exception
+            LastIntError = ex.Message & vbCrLf & ex.StackTrace
+            WLog("Stop " & SerName & " Failed" & vbCrLf & LastIntError, True, True)
         End Try
     End Function
 
@@ -144,6 +152,7 @@ Public Class WebCheckMCP
             End If
         Catch ex As Exception
             LastIntError = ex.Message & vbCrLf & ex.StackTrace
+            WLog("Start " & SerName & " Failed" & vbCrLf & LastIntError, True, True)
         End Try
     End Function
     '
@@ -154,10 +163,11 @@ Public Class WebCheckMCP
         ' CreateSubKey creates the key under HKLM if it is absent. A missing value or any failure
         ' yields DefVal.
         Try
-            Dim regkey As RegistryKey
             Dim strRet As String
-            regkey = Registry.LocalMachine.CreateSubKey("SOFTWARE").CreateSubKey(Application.CompanyName).CreateSubKey(Application.ProductName)
-            strRet = regkey.GetValue(Keyname, DefVal)
+            Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
+                  regkey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                strRet = regkey.GetValue(Keyname, DefVal)
+            End Using
             Return strRet
         Catch
             Return DefVal

@@ -103,11 +103,14 @@ Public Class WebChecksrv
         Try
             ' CreateSubKey creates any missing part of the path under HKLM, which needs write
             ' access; any failure returns DefVal.
-            Dim skname As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE").CreateSubKey(Application.CompanyName).CreateSubKey(Application.ProductName)
+            Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
+                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
 
-            Dim SSK As RegistryKey = skname.CreateSubKey(TheUrl)
+                Using SSK As RegistryKey = skname.CreateSubKey(TheUrl)
 
-            Ret = SSK.GetValue(Keyname, DefVal)
+                    Ret = SSK.GetValue(Keyname, DefVal)
+                End Using
+            End Using
 
         Catch ex As Exception
             Ret = DefVal
@@ -119,10 +122,12 @@ Public Class WebChecksrv
     Function GetAppSetting2() As Array
         Dim ret As Array
         Try
-            Dim skname As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE").CreateSubKey(Application.CompanyName).CreateSubKey(Application.ProductName)
+            Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
+                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
 
-            ' Each subkey name under the product key is one URL to check.
-            ret = skname.GetSubKeyNames
+                ' Each subkey name under the product key is one URL to check.
+                ret = skname.GetSubKeyNames
+            End Using
         Catch ex As Exception
             ret = Nothing
         End Try
@@ -226,16 +231,19 @@ Public Class WebChecksrv
         ' Returns False only if building or sending the message threw.
         Send_EMail = True
         Try
-            Dim oMessage As New System.Net.Mail.MailMessage( _
+            Using oMessage As New System.Net.Mail.MailMessage( _
                            GetAppSetting("EMailSender", "admin@company.example"), EMTo, TxtSubject, TxtBody)
-            oMessage.IsBodyHtml = False
+                oMessage.IsBodyHtml = False
 
 
-            Dim Smtp As New System.Net.Mail.SmtpClient(GetAppSetting("EMailSerNam", "mail.company.example"))
-            Smtp.Send(oMessage)
+                Using Smtp As New System.Net.Mail.SmtpClient(GetAppSetting("EMailSerNam", "mail.company.example"))
+                    Smtp.Send(oMessage)
+                End Using
+            End Using
 
         Catch ex As Exception
             Send_EMail = False
+            WLog("Send E-Mail Failed" & vbCrLf & ex.Message, True, True)
         End Try
 
     End Function
@@ -259,8 +267,10 @@ Public Class WebChecksrv
 
     Function GetAppSetting(ByVal Keyname As String, Optional ByVal DefVal As String = "") As String
         Try
-            Dim skname As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE").CreateSubKey(Application.CompanyName).CreateSubKey(Application.ProductName)
-            GetAppSetting = skname.GetValue(Keyname, DefVal)
+            Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
+                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                GetAppSetting = skname.GetValue(Keyname, DefVal)
+            End Using
         Catch ex As Exception
             GetAppSetting = DefVal
         End Try

@@ -13,7 +13,7 @@ Public Class WebChecksrv
     Public WithEvents T1 As New System.Timers.Timer
     Public Dt As New System.Data.DataTable
     Dim myReq As System.Net.HttpWebRequest
-    Dim MyResq As System.Net.HttpWebResponse
+    Dim MyResp As System.Net.HttpWebResponse
     Dim Exx As Exception
 
 
@@ -81,7 +81,7 @@ Public Class WebChecksrv
         Dim Str As Array
         Dim I As Integer
 
-        Str = GetAppSetting2()
+        Str = GetUrlList()
 
         ' Rows are rebuilt on every tick, so removed subkeys drop out of the check list.
         Dt.Rows.Clear()
@@ -89,7 +89,7 @@ Public Class WebChecksrv
 
         Dim R As DataRow
 
-        ' If GetAppSetting2 returned Nothing, Str.Length throws, and T1_Tick logs the error and
+        ' If GetUrlList returned Nothing, Str.Length throws, and T1_Tick logs the error and
         ' the service stops.
         For I = 0 To Str.Length - 1
             R = Dt.NewRow
@@ -98,17 +98,17 @@ Public Class WebChecksrv
         Next
 
     End Sub
-    Function GetAppSetting3(ByVal TheUrl As String, ByVal Keyname As String, Optional ByVal DefVal As String = "") As String
+    Function GetUrlSetting(ByVal TheUrl As String, ByVal Keyname As String, Optional ByVal DefVal As String = "") As String
         Dim Ret As String
         Try
             ' CreateSubKey creates any missing part of the path under HKLM, which needs write
             ' access; any failure returns DefVal.
             Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
-                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                  ProductKey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
 
-                Using SSK As RegistryKey = skname.CreateSubKey(TheUrl)
+                Using UrlKey As RegistryKey = ProductKey.CreateSubKey(TheUrl)
 
-                    Ret = SSK.GetValue(Keyname, DefVal)
+                    Ret = UrlKey.GetValue(Keyname, DefVal)
                 End Using
             End Using
 
@@ -119,14 +119,14 @@ Public Class WebChecksrv
         Return Ret
 
     End Function
-    Function GetAppSetting2() As Array
+    Function GetUrlList() As Array
         Dim ret As Array
         Try
             Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
-                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                  ProductKey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
 
                 ' Each subkey name under the product key is one URL to check.
-                ret = skname.GetSubKeyNames
+                ret = ProductKey.GetSubKeyNames
             End Using
         Catch ex As Exception
             ret = Nothing
@@ -140,15 +140,13 @@ Public Class WebChecksrv
             T1.Enabled = False 'Disable The T1 Timer While WE check
             WLog("Registry List Read", True)
             Dim R As DataRow
-            Dim I As Integer = 0
             Dim DoStop As Boolean = False
             For Each R In Dt.Rows
                 WLog("Start Check For Site: " & R(0), True)
-                ' CheckIt returns True when the request threw, so the True branch below is the
-                ' failure path.
-                Dim IsOk = CheckIt(R(0))
+                ' CheckIt returns True when the request threw.
+                Dim HasFailed = CheckIt(R(0))
 
-                If IsOk Then
+                If HasFailed Then
                     WLog("T1 Did Not Find URL for " & R(0), True, True)
                     ' Exx holds the exception stored by the CheckIt call just above, so its
                     ' message belongs to this site.
@@ -179,15 +177,15 @@ Public Class WebChecksrv
                 ' TimeOut is in seconds, so 30 gives 30000 ms. Any exception here counts the site
                 ' as failed.
                 myReq.Timeout = CDbl(GetAppSetting("TimeOut")) * 1000
-                MyResq = myReq.GetResponse
-                MyResq.Close()
+                MyResp = myReq.GetResponse
+                MyResp.Close()
             End If
         Catch ex As Exception
             Exx = ex
             Ret = True
         Finally
             myReq = Nothing
-            MyResq = Nothing
+            MyResp = Nothing
         End Try
         Return Ret
     End Function
@@ -268,8 +266,8 @@ Public Class WebChecksrv
     Function GetAppSetting(ByVal Keyname As String, Optional ByVal DefVal As String = "") As String
         Try
             Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
-                  skname As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
-                GetAppSetting = skname.GetValue(Keyname, DefVal)
+                  ProductKey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                GetAppSetting = ProductKey.GetValue(Keyname, DefVal)
             End Using
         Catch ex As Exception
             GetAppSetting = DefVal

@@ -28,13 +28,13 @@ Public Class WebCheckMCP
             T1.Enabled = False
             ' A missing or unreadable FTPActive value counts as False, so the companion is
             ' stopped. Text that is not a Boolean throws.
-            ProcProc("WebCheckSrv", CBool(GetAppSetting("FTPActive", "False")))
+            ControlService("WebCheckSrv", CBool(GetAppSetting("FTPActive", "False")))
             T1.Enabled = True
         Catch ex As Exception
             WLog("Error in Timer1_Elapsed of WebCheckMCP" & vbCrLf & ex.Message & vbCrLf & ex.StackTrace, False)
         End Try
     End Sub
-    Private Sub ProcProc(ByVal ServiceName As String, ByVal IsActive As Boolean)
+    Private Sub ControlService(ByVal ServiceName As String, ByVal IsActive As Boolean)
         '
         '   Procedure to restart the WebCheckSrv Service
         '
@@ -163,12 +163,10 @@ Public Class WebCheckMCP
         ' CreateSubKey creates the key under HKLM if it is absent. A missing value or any failure
         ' yields DefVal.
         Try
-            Dim strRet As String
             Using SoftwareKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE"), CompanyKey As RegistryKey = SoftwareKey.CreateSubKey(Application.CompanyName),
-                  regkey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
-                strRet = regkey.GetValue(Keyname, DefVal)
+                  ProductKey As RegistryKey = CompanyKey.CreateSubKey(Application.ProductName)
+                Return ProductKey.GetValue(Keyname, DefVal)
             End Using
-            Return strRet
         Catch
             Return DefVal
         End Try
